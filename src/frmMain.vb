@@ -298,7 +298,7 @@ Public Class frmMain
             .Columns(4).Width = 100
             .Columns(5).Width = 300
             .Columns(6).Width = 90
-            .Columns(7).Width = 0
+            .Columns(7).Width = .Columns(7).MinimumWidth
             ' Column 0 takes whatever width the other six leave, so it has to be computed after
             ' they are set.
             .Columns(0).Width = Gridview1.Width - .Columns(1).Width - .Columns(2).Width - .Columns(3).Width - _

@@ -225,7 +225,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strText = frmStrings.Label24.Text & ": " & _
                                                   frmMain.GetDeviceName(intDeviceNum)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.DeviceInfo
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                 End If
 
                 ' Row text prefixes: Label1 is used for device-wide states, Label2 for detector 1
@@ -251,7 +251,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strText = frmStringsTTS.Label28.Text & ": " & CStr(bytNumberOfDetectors)
 
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.DeviceInfo
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
 
                     blnSerialUpdate = True
                 End If
@@ -276,7 +276,7 @@ Module modTP5
                                                       mclsNew.pSerialDet1
 
                         aGrid(CInt(lCount)).strValue = ""
-                        aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.DeviceInfo
+                        aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
 
                         blnSerialUpdate = True
                     End If
@@ -296,7 +296,7 @@ Module modTP5
                                                       ": " & _
                                                       mclsNew.pSerialDet2
                         aGrid(CInt(lCount)).strValue = ""
-                        aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.DeviceInfo
+                        aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
 
                         blnSerialUpdate = True
                     End If
@@ -356,7 +356,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
                     ' Information, action and fire relays are typed Infos. The fault relay below
                     ' is typed Faults.
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Infos
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -376,7 +376,7 @@ Module modTP5
                                                   frmStringsTTS.Label5.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Infos
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -396,7 +396,7 @@ Module modTP5
                                                   frmStringsTTS.Label6.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Infos
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -416,7 +416,7 @@ Module modTP5
                                                   frmStringsTTS.Label7.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -439,7 +439,7 @@ Module modTP5
                                                   frmStringsTTS.Label4.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Infos
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -459,7 +459,7 @@ Module modTP5
                                                   frmStringsTTS.Label5.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Infos
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -479,7 +479,7 @@ Module modTP5
                                                   frmStringsTTS.Label6.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Infos
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -499,7 +499,7 @@ Module modTP5
                                                   frmStringsTTS.Label7.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -519,7 +519,7 @@ Module modTP5
                                                   frmStringsTTS.Label8.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -538,7 +538,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -558,7 +558,7 @@ Module modTP5
                                                   frmStringsTTS.Label8.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -577,7 +577,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -597,7 +597,7 @@ Module modTP5
                                                   frmStringsTTS.Label10.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Nr2 CommunicationErrorDet2
@@ -616,7 +616,7 @@ Module modTP5
                                                   frmStringsTTS.Label10.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Nr1 CommunicationError
@@ -638,7 +638,7 @@ Module modTP5
                                                   frmStringsTTS.Label10.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -658,7 +658,7 @@ Module modTP5
                                                   frmStringsTTS.Label11.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -681,7 +681,7 @@ Module modTP5
                                                   frmStringsTTS.Label19.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Cutoff
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
 
                 End If
 
@@ -700,7 +700,7 @@ Module modTP5
                                                   frmStringsTTS.Label20.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Cutoff
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
 
                 End If
 
@@ -720,7 +720,7 @@ Module modTP5
                                                   frmStringsTTS.Label12.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -741,7 +741,7 @@ Module modTP5
                                                   frmStringsTTS.Label13.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -760,7 +760,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -779,7 +779,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -798,7 +798,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label16.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -817,7 +817,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -837,7 +837,7 @@ Module modTP5
                                                   frmStringsTTS.Label13.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -856,7 +856,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -875,7 +875,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -894,7 +894,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label16.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -913,7 +913,7 @@ Module modTP5
                                                   " " & _
                                                   frmStringsTTS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Faults
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -933,7 +933,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strText = frmStringsTTS.Label23.Text
 
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
-                    aGrid(CInt(lCount)).intEventType = tabTP4_GridEvents.Cutoff
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
 
                 End If
 

@@ -196,7 +196,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum)
                 aGrid(lCount).strValue = ""
-                aGrid(lCount).intEventType = frmMain.EVENT.INFO
+                aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
             End If
 
             ' Strings festlegen
@@ -217,7 +217,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTTS.Label28.Text & ": " & CStr(NumOfDetectors)
                 aGrid(lCount).strValue = ""
-                aGrid(lCount).intEventType = frmMain.EVENT.INFO
+                aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
                 ' Marks that both snapshots must be reloaded from this record before the flag
                 ' comparisons.
                 blnDetectorInfoExists = True
@@ -233,7 +233,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label18.Text & ": " & mclsNew.pSerialDet1
                 aGrid(lCount).strValue = ""
-                aGrid(lCount).intEventType = frmMain.EVENT.INFO
+                aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
                 blnDetectorInfoExists = True
             End If
 
@@ -247,7 +247,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label18.Text & ": " & mclsNew.pSerialDet2
                 aGrid(lCount).strValue = ""
-                aGrid(lCount).intEventType = frmMain.EVENT.INFO
+                aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
                 blnDetectorInfoExists = True
             End If
 
@@ -297,7 +297,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label4.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.ALARM
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             ' Action-Relais 1 aktiv?
@@ -311,7 +311,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label5.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.ALARM
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             ' Alarm-Relais 1 aktiv?
@@ -325,7 +325,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label6.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.ALARM
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             ' Alarm-Relais 2 aktiv?
@@ -339,7 +339,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label4.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.ALARM
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             ' Action-Relais 2 aktiv?
@@ -353,7 +353,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label5.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.ALARM
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             ' Alarm-Relais 2 aktiv?
@@ -367,7 +367,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label6.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.ALARM
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             ' Linienfehler
@@ -382,7 +382,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTTS.Label7.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Meldergehäuse Luftstrom zu niedrig?
@@ -396,7 +396,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label8.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Meldergehäuse Luftstrom zu hoch?
@@ -410,7 +410,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label9.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Meldergehäuse Luftstrom zu niedrig?
@@ -424,7 +424,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label8.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Meldergehäuse Luftstrom zu hoch?
@@ -438,7 +438,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label9.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Meldergehäuse Kommunikationsfehler?
@@ -452,7 +452,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label10.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Meldergehäuse Kommunikationsfehler?
@@ -466,7 +466,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label10.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Kommunikationsfehler
@@ -482,7 +482,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = strInfoPrefix & " " & frmStringsTTS.Label10.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Gesamtfehler
@@ -496,7 +496,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = strInfoPrefix & " " & frmStringsTTS.Label11.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Betriebsbereitschaft
@@ -511,7 +511,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTTS.Label25.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.STATUS
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             ' WrongID 1
@@ -525,7 +525,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label26.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' WrongID 2
@@ -539,7 +539,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label26.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' WrongSensitivity 1
@@ -553,7 +553,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label27.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' WrongSensitivity 2
@@ -567,7 +567,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label27.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Detektor defekt 1
@@ -581,7 +581,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label13.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Programmfehler 1
@@ -595,7 +595,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label14.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Detektor verschmutzt 1
@@ -609,7 +609,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label15.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Potentiometer Druck 1
@@ -623,7 +623,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label16.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Luftstromgrenze 1
@@ -637,7 +637,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                 aGrid(lCount).strText = strDet1Prefix & " " & frmStringsTTS.Label17.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Detektor defekt 2
@@ -651,7 +651,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label13.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Programmfehler 2
@@ -665,7 +665,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label14.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Detektor verschmutzt 2
@@ -679,7 +679,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label15.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Potentiometer Druck 2
@@ -693,7 +693,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label16.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Luftstromgrenze 2
@@ -707,7 +707,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                 aGrid(lCount).strText = strDet2Prefix & " " & frmStringsTTS.Label17.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.FAULT
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             ' Alternative Anregung
@@ -722,7 +722,7 @@ Module modTTSLSN
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTTS.Label23.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = frmMain.EVENT.STATUS
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             ' Reached only when every comparison finished without an exception.

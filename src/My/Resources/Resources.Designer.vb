@@ -137,9 +137,9 @@ Namespace My.Resources
             End Get
         End Property
         
-        Friend ReadOnly Property WAGTitanus2() As System.Drawing.Bitmap
+        Friend ReadOnly Property WAGTelrilor2() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("WAGTitanus2", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("WAGTelrilor2", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
