@@ -155,6 +155,12 @@ Friend Class DialogAnswers
         Next
     End Sub
 
+    Friend ReadOnly Property AllUsed As Boolean
+        Get
+            Return mqAnswers.Count = 0
+        End Get
+    End Property
+
     Friend Shared Sub ClickOK(ByVal f As Form)
         CType(f.AcceptButton, Button).PerformClick()
     End Sub
