@@ -583,6 +583,8 @@ Public Class frmMain
                 If intHour < 0 Or intHour > 23 Then
                     blnError = True
                 End If
+            Else 'if strHour is no numbers = error
+                blnError = True
             End If
 
             If IsNumeric(strMinute) Then
@@ -590,6 +592,8 @@ Public Class frmMain
                 If intMinute < 0 Or intMinute > 59 Then
                     blnError = True
                 End If
+            Else 'if strMinute is no numbers = error
+                blnError = True
             End If
 
             If IsNumeric(strSecond) Then
@@ -597,6 +601,8 @@ Public Class frmMain
                 If intSecond < 0 Or intSecond > 59 Then
                     blnError = True
                 End If
+            Else 'if strSecond is no numbers = error
+                blnError = True
             End If
 
             If blnError Then

@@ -17,7 +17,7 @@ Public Class LoadRulesTests
     Public Sub CheckTimeAcceptsOnlyRealTimes()
         Using f As New frmMain()
             Assert.Equal(CStr(TimeSerial(23, 59, 59)), CallPrivate(f, "CheckTime", "23:59:59"))
-            For Each strTime As String In {"24:00:00", "12:60:00", "12:00:60", "1:00:00"}
+            For Each strTime As String In {"24:00:00", "12:60:00", "12:00:60", "1:00:00", "xx:yy:zz", "12:3x:00", "12:30:s0"}
                 Assert.Equal("", CallPrivate(f, "CheckTime", strTime))
             Next
         End Using
