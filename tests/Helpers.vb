@@ -49,8 +49,10 @@ Friend Module Helpers
     ''' A SUPER·SENS line: relay bits in the machine area, pipe bits in the alarm area.
     ''' </summary>
     Friend Function TssLine(ByVal datDay As Date, ByVal strTime As String, ByVal intRelays As Integer, ByVal intPipes As Integer) As String
-        Return LogLine(Record(28, 0, "5324", 1, LogDate(datDay), 2, strTime, 3, "G", 4, "0;0",
-                              5, "0;0;0;" & intRelays & ";0;0", 6, "0;0;0;" & intPipes & ";0;0"))
+        Dim astrFields() As String = DeviceTests.Tss(intRelays, intPipes)
+        astrFields(1) = LogDate(datDay)
+        astrFields(2) = strTime
+        Return LogLine(astrFields)
     End Function
 
     ''' <summary>
