@@ -24,10 +24,7 @@ Public Class DeviceTests
         Dim astrLines As New List(Of String)
         For Each objItem In {New With {.Fields = astrQuiet, .Time = "08:00:00"}, New With {.Fields = astrFlipped, .Time = "09:00:00"},
                              New With {.Fields = astrQuiet, .Time = "10:00:00"}}
-            Dim astrFields() As String = CType(objItem.Fields.Clone(), String())
-            astrFields(1) = LogDate(mdatDay)
-            astrFields(2) = objItem.Time
-            astrLines.Add(LogLine(astrFields))
+            astrLines.Add(DatedLine(objItem.Fields, mdatDay, objItem.Time))
         Next
         Return astrLines.ToArray()
     End Function

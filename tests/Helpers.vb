@@ -41,18 +41,21 @@ Friend Module Helpers
         Return strText & modChecksum.CRCCheck(abytText, 0, abytText.Length - 1)
     End Function
 
-    Friend Function LogDate(ByVal datDay As Date) As String
-        Return datDay.ToString("dd.MM.yy", Globalization.CultureInfo.InvariantCulture)
+    ''' <summary>
+    ''' The log line of a record, with the day and time put in its date and time fields.
+    ''' </summary>
+    Friend Function DatedLine(ByVal astrRecord() As String, ByVal datDay As Date, ByVal strTime As String) As String
+        Dim astrFields() As String = CType(astrRecord.Clone(), String())
+        astrFields(1) = datDay.ToString("dd.MM.yy", Globalization.CultureInfo.InvariantCulture)
+        astrFields(2) = strTime
+        Return LogLine(astrFields)
     End Function
 
     ''' <summary>
     ''' A SUPER·SENS line: relay bits in the machine area, pipe bits in the alarm area.
     ''' </summary>
     Friend Function TssLine(ByVal datDay As Date, ByVal strTime As String, ByVal intRelays As Integer, ByVal intPipes As Integer) As String
-        Dim astrFields() As String = DeviceTests.Tss(intRelays, intPipes)
-        astrFields(1) = LogDate(datDay)
-        astrFields(2) = strTime
-        Return LogLine(astrFields)
+        Return DatedLine(DeviceTests.Tss(intRelays, intPipes), datDay, strTime)
     End Function
 
     ''' <summary>
