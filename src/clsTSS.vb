@@ -326,7 +326,7 @@ Public Class clsTSS
             'Check TSS-relays
             'Fire alarm relay: load relays parameters
             If (aStatus1(3) >> 0 And MASK_BIT) = 0 Then
-                ' Relay flags come from bits 0 to 3 of aStatus1(3). Example: &H0A (binary
+                ' Relay flags come from bits 0 to 4 of aStatus1(3). Example: &H0A (binary
                 ' 00001010) gives fire False, action True, info False and fault relay 1 True.
                 pFireAlarmRelay = False
             Else
@@ -350,11 +350,17 @@ Public Class clsTSS
             Else
                 pFaultRelay1 = True
             End If
+            'Fault relay2: load relays parameters
+            If (aStatus1(3) >> 4 And MASK_BIT) = 0 Then
+                pFaultRelay2 = False
+            Else
+                pFaultRelay2 = True
+            End If
 
             'Check TSS-Pipe
             'Pipe 1 open: load pipe parameters
             If (aStatus2(3) >> 0 And MASK_BIT) = 0 Then
-                ' Pipe and sensor damage flags come from aStatus2(3), bits 0, 2, 4, 6 and 7. Each
+                ' Pipe and sensor damage flags come from aStatus2(3), bits 0 to 7. Each
                 ' test shifts the wanted bit down to position 0 and masks it with MASK_BIT. For
                 ' example, &H44 >> 2 And 1 gives 1, so Pipe1Close is True. In VB >> binds tighter
                 ' than And, so the shift needs no extra parentheses.
@@ -362,17 +368,35 @@ Public Class clsTSS
             Else
                 pPipe1Open = True
             End If
+            'Pipe 2 open: load pipe parameters
+            If (aStatus2(3) >> 1 And MASK_BIT) = 0 Then
+                pPipe2Open = False
+            Else
+                pPipe2Open = True
+            End If
             'Pipe 1 close: load pipe parameters
             If (aStatus2(3) >> 2 And MASK_BIT) = 0 Then
                 pPipe1Close = False
             Else
                 pPipe1Close = True
             End If
+            'Pipe 2 close: load pipe parameters
+            If (aStatus2(3) >> 3 And MASK_BIT) = 0 Then
+                pPipe2Close = False
+            Else
+                pPipe2Close = True
+            End If
             'Sensor 1 damage: load pipe parameters
             If (aStatus2(3) >> 4 And MASK_BIT) = 0 Then
                 pSensor1Damage = False
             Else
                 pSensor1Damage = True
+            End If
+            'Sensor 2 damage: load pipe parameters
+            If (aStatus2(3) >> 5 And MASK_BIT) = 0 Then
+                pSensor2Damage = False
+            Else
+                pSensor2Damage = True
             End If
             'Temperature sensor damage: load pipe parameters
             If (aStatus2(3) >> 6 And MASK_BIT) = 0 Then
@@ -390,7 +414,7 @@ Public Class clsTSS
             'Check TSS-Sensors
             'No inital value: load sensors parameters
             If (aStatus2(4) >> 0 And MASK_BIT) = 0 Then
-                ' Sensor flags come from aStatus2(4), bits 0 to 4 and bit 6.
+                ' Sensor flags come from aStatus2(4), bits 0 to 7.
                 pNoInitialValue = False
             Else
                 pNoInitialValue = True
@@ -419,21 +443,39 @@ Public Class clsTSS
             Else
                 pFaultDetector1 = True
             End If
+            'Fault detector2: load sensors parameters
+            If (aStatus2(4) >> 5 And MASK_BIT) = 0 Then
+                pFaultDetector2 = False
+            Else
+                pFaultDetector2 = True
+            End If
             'Wrong detector type1: load sensors parameters
             If (aStatus2(4) >> 6 And MASK_BIT) = 0 Then
                 pWrongDetectorType1 = False
             Else
                 pWrongDetectorType1 = True
             End If
+            'Wrong detector type2: load sensors parameters
+            If (aStatus2(4) >> 7 And MASK_BIT) = 0 Then
+                pWrongDetectorType2 = False
+            Else
+                pWrongDetectorType2 = True
+            End If
 
             'Check TSS-Smokedetector
             'Smoke signal invalid: load detector parameters
             If (aStatus2(5) >> 0 And MASK_BIT) = 0 Then
-                ' Smoke detector flags come from aStatus2(5), bits 0, 2 and 3. Bits 4 to 7 of the
+                ' Smoke detector flags come from aStatus2(5), bits 0 to 3. Bits 4 to 7 of the
                 ' same byte feed the system flags below.
                 pSmokeSignalInvalid1 = False
             Else
                 pSmokeSignalInvalid1 = True
+            End If
+            'Smoke signal invalid 2: load detector parameters
+            If (aStatus2(5) >> 1 And MASK_BIT) = 0 Then
+                pSmokeSignalInvalid2 = False
+            Else
+                pSmokeSignalInvalid2 = True
             End If
             'Sensitivity changed: load detector parameters
             If (aStatus2(5) >> 2 And MASK_BIT) = 0 Then
