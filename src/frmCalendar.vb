@@ -17,7 +17,7 @@ Public Class frmCalendar
         calborder = Me.objMonthCalendar.Left
         ' Sizes the form so the calendar keeps its left gap on both sides, centring it.
         Me.Width = (2 * bordersize + (2 * calborder)) + Me.objMonthCalendar.ClientSize.Width
-        Me.btnCancel.Left = bordersize + (Me.ClientSize.Width - Me.btnCancel.ClientSize.Width) / 2
+        Me.btnCancel.Left = (Me.ClientSize.Width - Me.btnCancel.ClientSize.Width) / 2
     End Sub
 
 End Class
