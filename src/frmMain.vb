@@ -428,7 +428,7 @@ Public Class frmMain
             Case 10
                 strReturn = "TELRILOR PRO·SENS LSNi"
             Case 11
-                strReturn = "TELRILOR RACK·SENS"
+                strReturn = "TELRILOR RACK·SENS PSW"
             Case Else
                 strReturn = "Unknown"
         End Select

@@ -121,7 +121,7 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub RackSensPsw()
-        Assert.Equal(Expected("TELRILOR RACK·SENS", "Fire alarm", 1, "Fault"), Rows(Day(Trs("28974", 0, 64, 0), Trs("28974", 0, 0, 1))))
+        Assert.Equal(Expected("TELRILOR RACK·SENS PSW", "Fire alarm", 1, "Fault"), Rows(Day(Trs("28974", 0, 64, 0), Trs("28974", 0, 0, 1))))
     End Sub
 
 End Class
