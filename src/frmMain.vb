@@ -643,7 +643,7 @@ Public Class frmMain
         ' starts until a folder is chosen again.
         mudtData.strDir = ""
         objFileSystemWatcher.EnableRaisingEvents = False
-        ShowWorkingState(False)
+        ShowWorkingState(objBackgroundWorkerCheckfile.IsBusy)
         SetStatusLine(frmStrings.Label11.Text, STATUSICON.NONE)
     End Sub
 
@@ -1121,6 +1121,10 @@ Public Class frmMain
                         Dim use1 As Integer
 
                         While Not MyReader.EndOfData
+                            If objBackgroundWorkerCheckfile.CancellationPending Then
+                                e.Cancel = True
+                                Exit Sub
+                            End If
                             lngLineCount += 1
                             ' ReadLine returns the raw line, so the delimiter set on the parser is
                             ' not used. The split on tab below is what produces the fields, and
@@ -1393,6 +1397,14 @@ Public Class frmMain
         Dim blnOneFileExists As Boolean
 
         ShowWorkingState(False)
+
+        ' A load that raised shows its error, and a cancelled one keeps the folder-change status.
+        If e.Error IsNot Nothing Then
+            SetStatusLine(e.Error.Message, STATUSICON.NONE)
+            Exit Sub
+        ElseIf e.Cancelled Then
+            Exit Sub
+        End If
 
         blnOneFileExists = False
         ' Starts at 1 so the lead-in day never decides whether anything was found.

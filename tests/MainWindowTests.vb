@@ -71,6 +71,14 @@ Public Class MainWindowTests
                 CallPrivate(f.picInfoClickable, "OnClick", EventArgs.Empty)
                 Application.DoEvents()
                 Assert.Equal({strReport, strReport}, objAnswers.Messages)
+
+                Using New IO.FileStream(IO.Path.Combine(objFolder.Path, "26121400.txt"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None)
+                    f.btnNext.PerformClick()
+                    WaitLoaded(f)
+                End Using
+                Assert.Empty(GridTexts(f))
+                Assert.Contains("26121400.txt", f.lblStatus.Text)
+                Assert.True(f.picNone.Visible)
             End Using
         End Using
     End Sub
