@@ -1097,9 +1097,9 @@ Public Class frmMain
         ' Indexed by the DEVICE values 0 to 11. A new device number needs this bound,
         ' CheckDeviceHash and the Select below changed together.
         Dim intNumOfDevices(11) As Integer
-        Dim alb2 As Byte()
-        Dim alb3 As Byte()
-        Dim errp As Integer
+        Dim abytLine As Byte()
+        Dim abytChecksum As Byte()
+        Dim intPos As Integer
 
         debugZeitStart = Now
         mintReadErrors = 0
@@ -1115,10 +1115,8 @@ Public Class frmMain
                     With MyReader
                         .SetDelimiters(New String() {mstrDELIMETER})
                         Dim currentRow As String()
-                        Dim str1 As String
-                        Dim s1 As String
-                        Dim cha1 As Char()
-                        Dim use1 As Integer
+                        Dim strLine As String
+                        Dim intCRCResult As Integer
 
                         While Not MyReader.EndOfData
                             If objBackgroundWorkerCheckfile.CancellationPending Then
@@ -1129,64 +1127,63 @@ Public Class frmMain
                             ' ReadLine returns the raw line, so the delimiter set on the parser is
                             ' not used. The split on tab below is what produces the fields, and
                             ' quotes get no special handling.
-                            str1 = MyReader.ReadLine()
-                            s1 = str1
-                            cha1 = New Char(0) {vbTab}
-                            currentRow = s1.Split(cha1)
-                            ' -1 marks the line as not verified. Only lines that set use1 to 0
-                            ' above reach the decoders.
-                            use1 = -1
+                            strLine = MyReader.ReadLine()
+                            currentRow = strLine.Split(CChar(mstrDELIMETER))
+                            ' -1 marks the line as not verified. Only lines that set intCRCResult
+                            ' to 0 below reach the decoders.
+                            intCRCResult = -1
 
                             '-----------------------------------------------------------
                             '-----------------------------------------------------------
                             Try
-                                Dim lengthslb As Integer
-                                Dim wholelength As Integer
-                                Dim hchecklength As Integer
+                                Dim intCoveredLength As Integer
+                                Dim intLineLength As Integer
+                                Dim intChecksumLength As Integer
                                 'test für rest
-                                wholelength = str1.Length
-                                hchecklength = currentRow(currentRow.GetUpperBound(0)).Length
+                                intLineLength = strLine.Length
+                                intChecksumLength = currentRow(currentRow.GetUpperBound(0)).Length
 
-                                ' lengthslb is everything up to and including the last tab, i.e.
-                                ' the part the checksum covers. For example, a 40-character line
-                                ' ending in a 5-digit checksum field gives 40 - 5 = 35.
-                                lengthslb = wholelength - hchecklength
+                                ' intCoveredLength is everything up to and including the last
+                                ' tab, i.e. the part the checksum covers. For example, a
+                                ' 40-character line ending in a 5-digit checksum field gives
+                                ' 40 - 5 = 35.
+                                intCoveredLength = intLineLength - intChecksumLength
 
                                 'TopSens//ProSens min 10 weil es sonst beim einlesen der header probleme gibt
-                                If lengthslb > 10 And IsNumeric(currentRow(currentRow.GetUpperBound(0))) = True Then
-                                    Dim wert9 As UInt16
+                                If intCoveredLength > 10 And IsNumeric(currentRow(currentRow.GetUpperBound(0))) = True Then
+                                    Dim uintChecksum As UInt16
 
                                     ' A checksum field above 65535, or one that is negative,
                                     ' cannot become a UInt16. It raises here, and the Catch leaves
-                                    ' use1 at -1, so the line is dropped.
-                                    wert9 = currentRow(currentRow.GetUpperBound(0))
-                                    ' The buffer holds lengthslb character bytes followed by 2
-                                    ' checksum bytes. For 35 covered characters that is 37 bytes,
-                                    ' indices 0 to 36.
-                                    ReDim alb2(lengthslb - 1 + 2)
+                                    ' intCRCResult at -1, so the line is dropped.
+                                    uintChecksum = currentRow(currentRow.GetUpperBound(0))
+                                    ' The buffer holds intCoveredLength character bytes followed
+                                    ' by 2 checksum bytes. For 35 covered characters that is 37
+                                    ' bytes, indices 0 to 36.
+                                    ReDim abytLine(intCoveredLength - 1 + 2)
 
-                                    For errp = 0 To alb2.GetUpperBound(0) - 2
+                                    For intPos = 0 To abytLine.GetUpperBound(0) - 2
                                         ' Each character is stored as a single byte. A character
                                         ' above 255 does not fit, raises, and the line is dropped
                                         ' the same way as an unparsable checksum.
-                                        alb2(errp) = AscW(str1.Substring(errp, 1))
+                                        abytLine(intPos) = AscW(strLine.Substring(intPos, 1))
                                     Next
 
                                     ' GetBytes follows the machine byte order. On little-endian
-                                    ' Windows, alb3(0) is the low byte.
-                                    alb3 = BitConverter.GetBytes(wert9)
+                                    ' Windows, abytChecksum(0) is the low byte.
+                                    abytChecksum = BitConverter.GetBytes(uintChecksum)
 
                                     ' The low byte goes last and the high byte just before it, so
                                     ' the checksum is appended high byte first. For example, 4660
                                     ' (hex 1234) appends 12 then 34.
-                                    alb2(alb2.GetUpperBound(0)) = alb3(0)
-                                    alb2(alb2.GetUpperBound(0) - 1) = alb3(1)
+                                    abytLine(abytLine.GetUpperBound(0)) = abytChecksum(0)
+                                    abytLine(abytLine.GetUpperBound(0) - 1) = abytChecksum(1)
 
                                     ' The whole buffer, data plus appended checksum, is passed in.
                                     ' Only a result of 0 counts as a match, and any other value
                                     ' adds one read error.
-                                    use1 = modChecksum.CRCCheck(alb2, 0, alb2.GetUpperBound(0))
-                                    If use1 <> 0 Then
+                                    intCRCResult = modChecksum.CRCCheck(abytLine, 0, abytLine.GetUpperBound(0))
+                                    If intCRCResult <> 0 Then
                                         mintReadErrors = mintReadErrors + 1
                                     End If
                                 End If
@@ -1196,11 +1193,9 @@ Public Class frmMain
                             '--------------------------------------------------------
                             '--------------------------------------------------------
 
-                            If use1 = 0 Then
+                            If intCRCResult = 0 Then
 
-                                str1 = currentRow(0)
-                                str1 = str1.Replace(" ", "")
-                                intDeviceTypeCheck = CheckDeviceHash(str1)
+                                intDeviceTypeCheck = CheckDeviceHash(currentRow(0).Replace(" ", ""))
 
                                 ' Only known device types with at least 12 fields are decoded.
                                 ' Index 0 holds the device hash, 1 the date, 2 the time and 3 the
