@@ -53,9 +53,6 @@ Public Class frmMain
         RACKSENSPSW = 11
     End Enum
 
-    ''' <summary>
-    ''' EventFilter compares intEventType against these values as literals 0 to 3.
-    ''' </summary>
     Public Enum ETYPE
         INTERN = 0
         ALARMS = 1
@@ -369,35 +366,35 @@ Public Class frmMain
             Select Case CInt(strHash)
                 Case mintHASH_SUPERSENS
 
-                    intReturn = 1
+                    intReturn = DEVICE.SUPERSENS
                 Case mintHASH_TOPSENS, mintHASH_TOPSENS002
 
-                    intReturn = 2
+                    intReturn = DEVICE.TOPSENS
                 Case mintHASH_PROSENSTP3
 
-                    intReturn = 3
+                    intReturn = DEVICE.PROSENSTP3
                 Case mintHASH_PROSENSTP4
 
-                    intReturn = 4
+                    intReturn = DEVICE.PROSENSTP4
                 Case mintHASH_PROSENSTP5
-                    intReturn = 5
+                    intReturn = DEVICE.PROSENSTP5
                 Case mintHASH_RACKSENS
-                    intReturn = 6
+                    intReturn = DEVICE.RACKSENS
                 Case mintHASH_MICROSENS
-                    intReturn = 7
+                    intReturn = DEVICE.MICROSENS
                 Case mintHASH_MICROSENSLSN
-                    intReturn = 8
+                    intReturn = DEVICE.MICROSENSLSN
                 Case mintHASH_TOPSENSLSN, mintHASH_TOPSENSLSNB
-                    intReturn = 9
+                    intReturn = DEVICE.TOPSENSLSN
                 Case mintHASH_PROSENSLSN, mintHASH_PROSENSLSNB
-                    intReturn = 10
+                    intReturn = DEVICE.PROSENSLSN
                 Case mintHASH_RACKSENSPSW
-                    intReturn = 11
+                    intReturn = DEVICE.RACKSENSPSW
                 Case Else
-                    intReturn = 0
+                    intReturn = DEVICE.UNKNOWN
             End Select
         Catch ex As Exception
-            intReturn = 0
+            intReturn = DEVICE.UNKNOWN
         End Try
         Return intReturn
     End Function
@@ -406,28 +403,28 @@ Public Class frmMain
         Dim strReturn As String
 
         Select Case intDevNum
-            Case 1
+            Case DEVICE.SUPERSENS
                 strReturn = "TELRILOR SUPER·SENS"
-            Case 2
+            Case DEVICE.TOPSENS
                 strReturn = "TELRILOR TOP·SENS"
-            Case 3
+            Case DEVICE.PROSENSTP3
                 strReturn = "TELRILOR PRO·SENS TP3"
-            Case 4
+            Case DEVICE.PROSENSTP4
                 strReturn = "TELRILOR PRO·SENS TP4"
-            Case 5
+            Case DEVICE.PROSENSTP5
                 strReturn = "TELRILOR PRO·SENS TP5"
-            Case 6
+            Case DEVICE.RACKSENS
                 strReturn = "TELRILOR RACK·SENS"
 
-            Case 7
+            Case DEVICE.MICROSENS
                 strReturn = "TELRILOR MICRO·SENS"
-            Case 8
+            Case DEVICE.MICROSENSLSN
                 strReturn = "TELRILOR MICRO·SENS LSNi"
-            Case 9
+            Case DEVICE.TOPSENSLSN
                 strReturn = "TELRILOR TOP·SENS LSNi"
-            Case 10
+            Case DEVICE.PROSENSLSN
                 strReturn = "TELRILOR PRO·SENS LSNi"
-            Case 11
+            Case DEVICE.RACKSENSPSW
                 strReturn = "TELRILOR RACK·SENS PSW"
             Case Else
                 strReturn = "Unknown"
@@ -1230,115 +1227,115 @@ Public Class frmMain
                                         End If
 
                                         Select Case intDeviceTypeCheck
-                                            Case 1
+                                            Case DEVICE.SUPERSENS
                                                 'super sens:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(1)
-                                                intNumOfDevices(1) += modTSS.Decoder_TSS(maGrid, mlngCount, strDay, strTime, currentRow, 1, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.SUPERSENS)
+                                                intNumOfDevices(DEVICE.SUPERSENS) += modTSS.Decoder_TSS(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.SUPERSENS, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(1)
-                                            Case 2
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.SUPERSENS)
+                                            Case DEVICE.TOPSENS
                                                 'top sens:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(2)
-                                                intNumOfDevices(2) += modTTS.Decoder_TTS(maGrid, mlngCount, strDay, strTime, currentRow, 2, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.TOPSENS)
+                                                intNumOfDevices(DEVICE.TOPSENS) += modTTS.Decoder_TTS(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.TOPSENS, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(2)
-                                            Case 3
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.TOPSENS)
+                                            Case DEVICE.PROSENSTP3
                                                 'pro sens 3:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(3)
-                                                intNumOfDevices(3) += modTP3.Decoder_TP3(maGrid, mlngCount, strDay, strTime, currentRow, 3, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.PROSENSTP3)
+                                                intNumOfDevices(DEVICE.PROSENSTP3) += modTP3.Decoder_TP3(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.PROSENSTP3, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(3)
-                                            Case 4
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.PROSENSTP3)
+                                            Case DEVICE.PROSENSTP4
                                                 'pro sens 4:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(4)
-                                                intNumOfDevices(4) += modTP4.Decoder_TP4(maGrid, mlngCount, strDay, strTime, currentRow, 4, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.PROSENSTP4)
+                                                intNumOfDevices(DEVICE.PROSENSTP4) += modTP4.Decoder_TP4(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.PROSENSTP4, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(4)
-                                            Case 5
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.PROSENSTP4)
+                                            Case DEVICE.PROSENSTP5
                                                 'pro sens 5:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(5)
-                                                intNumOfDevices(5) += modTP5.Decoder_TP5(maGrid, mlngCount, strDay, strTime, currentRow, 5, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.PROSENSTP5)
+                                                intNumOfDevices(DEVICE.PROSENSTP5) += modTP5.Decoder_TP5(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.PROSENSTP5, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(5)
-                                            Case 6
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.PROSENSTP5)
+                                            Case DEVICE.RACKSENS
                                                 'rack sens:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(6)
-                                                intNumOfDevices(6) += modTRS.Decoder_TRS(maGrid, mlngCount, strDay, strTime, currentRow, 6, blnIsNewDevice, 0)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.RACKSENS)
+                                                intNumOfDevices(DEVICE.RACKSENS) += modTRS.Decoder_TRS(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.RACKSENS, blnIsNewDevice, 0)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(6)
-                                            Case 7
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.RACKSENS)
+                                            Case DEVICE.MICROSENS
                                                 'micro sens:
 
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(7)
-                                                intNumOfDevices(7) += modTMS.Decoder_TMS(maGrid, mlngCount, strDay, strTime, currentRow, 7, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.MICROSENS)
+                                                intNumOfDevices(DEVICE.MICROSENS) += modTMS.Decoder_TMS(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.MICROSENS, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(7)
-                                            Case 8
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.MICROSENS)
+                                            Case DEVICE.MICROSENSLSN
                                                 'micro sens lsn i:
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(8)
-                                                intNumOfDevices(8) += modTMSLSN.Decoder_TMSLSN(maGrid, mlngCount, strDay, strTime, currentRow, 8, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.MICROSENSLSN)
+                                                intNumOfDevices(DEVICE.MICROSENSLSN) += modTMSLSN.Decoder_TMSLSN(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.MICROSENSLSN, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(8)
-                                            Case 9
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.MICROSENSLSN)
+                                            Case DEVICE.TOPSENSLSN
                                                 'top sens lsn i:
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(9)
-                                                intNumOfDevices(9) += modTTSLSN.Decoder_TTSLSN(maGrid, mlngCount, strDay, strTime, currentRow, 9, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.TOPSENSLSN)
+                                                intNumOfDevices(DEVICE.TOPSENSLSN) += modTTSLSN.Decoder_TTSLSN(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.TOPSENSLSN, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(9)
-                                            Case 10
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.TOPSENSLSN)
+                                            Case DEVICE.PROSENSLSN
                                                 'pro sens lsn i:
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(10)
-                                                intNumOfDevices(10) += modTPLSN.Decoder_TPLSN(maGrid, mlngCount, strDay, strTime, currentRow, 10, blnIsNewDevice)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.PROSENSLSN)
+                                                intNumOfDevices(DEVICE.PROSENSLSN) += modTPLSN.Decoder_TPLSN(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.PROSENSLSN, blnIsNewDevice)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(10)
-                                            Case 11
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.PROSENSLSN)
+                                            Case DEVICE.RACKSENSPSW
                                                 'rack sens psw:
                                                 If Not intPreviousNewDevice = 0 And Not intPreviousNewDevice = intDeviceTypeCheck Then
                                                     blnIsNewDevice = True
                                                 End If
-                                                intNumOfOldDevices = intNumOfDevices(11)
-                                                intNumOfDevices(11) += modTRS.Decoder_TRS(maGrid, mlngCount, strDay, strTime, currentRow, 11, blnIsNewDevice, 1)
+                                                intNumOfOldDevices = intNumOfDevices(DEVICE.RACKSENSPSW)
+                                                intNumOfDevices(DEVICE.RACKSENSPSW) += modTRS.Decoder_TRS(maGrid, mlngCount, strDay, strTime, currentRow, DEVICE.RACKSENSPSW, blnIsNewDevice, 1)
                                                 ' last value of "intNumOfNewDevices"
-                                                intNumOfNewDevices = intNumOfDevices(11)
+                                                intNumOfNewDevices = intNumOfDevices(DEVICE.RACKSENSPSW)
                                             Case Else
                                                 'unknown:
-                                                intNumOfDevices(0) = -1
+                                                intNumOfDevices(DEVICE.UNKNOWN) = -1
                                         End Select
 
                                         ' Restoring the count means decoding file 0 never advances
@@ -1464,25 +1461,25 @@ Public Class frmMain
 
         For i = 0 To maGrid.GetUpperBound(0)
             Select Case maGrid(i).intEventType
-                Case 0 'intern
+                Case ETYPE.INTERN
                     If chkFilterIntern.Checked Then
                         maGridFilter(i) = maGrid(i)
                     Else
                         maGridFilter(i).intNum = 0
                     End If
-                Case 1 'alarms
+                Case ETYPE.ALARMS
                     If chkFilterAlarms.Checked Then
                         maGridFilter(i) = maGrid(i)
                     Else
                         maGridFilter(i).intNum = 0
                     End If
-                Case 2 'faults
+                Case ETYPE.FAULTS
                     If chkFilterFaults.Checked Then
                         maGridFilter(i) = maGrid(i)
                     Else
                         maGridFilter(i).intNum = 0
                     End If
-                Case 3 'states
+                Case ETYPE.STATES
                     If chkFilterStates.Checked Then
                         maGridFilter(i) = maGrid(i)
                     Else
