@@ -196,7 +196,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum)
                 aGrid(lCount).strValue = ""
-                aGrid(lCount).intEventType = 0
+                aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
             End If
 
             If mclsOld.pSerialDev <> mclsNew.pSerialDev Then
@@ -212,7 +212,7 @@ Module modTMS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTMS.Label18.Text & ": " & mclsNew.pSerialDev
                     aGrid(lCount).strValue = ""
-                    aGrid(lCount).intEventType = 0
+                    aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
                     blnOKDev = True
                 End If
             End If
@@ -252,7 +252,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label12.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 1
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             'Fire
@@ -267,7 +267,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label13.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 1
+                aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
             End If
 
             'Fault
@@ -284,7 +284,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label14.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Feuerprobekammer belegt
@@ -317,7 +317,7 @@ Module modTMS
                     End Select
                     aGrid(lCount).strText = frmStringsTMS.Label16.Text & " " & strPart
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
             Next x
 
@@ -333,7 +333,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label15.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 3
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             'Fire Airflow too large
@@ -348,7 +348,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label1.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Fire Airflow too small
@@ -363,7 +363,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label2.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Airflow too large in Dynamic
@@ -378,7 +378,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label4.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Airflow too small in Dynamic
@@ -393,7 +393,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label5.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Airflow initialisation is tepmoary aborted
@@ -408,7 +408,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label3.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Chamber is dirty
@@ -423,7 +423,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label6.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Failure of one detector
@@ -438,7 +438,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label7.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Program error
@@ -453,7 +453,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label8.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Bus error
@@ -468,7 +468,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label10.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'StartUpState
@@ -483,7 +483,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label17.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 3
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             'Red. Fan activ
@@ -498,7 +498,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label11.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 3
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             'Wrong sensitivity
@@ -513,7 +513,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label9.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Bus ready
@@ -528,7 +528,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label19.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 3
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             'Room Identification: PreAlarm Failed
@@ -543,7 +543,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label20.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 2
+                aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
             End If
 
             'Room Identification: Learning State
@@ -558,7 +558,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label21.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 3
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             'Room Identification is running
@@ -573,7 +573,7 @@ Module modTMS
                 aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                 aGrid(lCount).strText = frmStringsTMS.Label22.Text
                 aGrid(lCount).strValue = ValueConvert(blnValue)
-                aGrid(lCount).intEventType = 3
+                aGrid(lCount).intEventType = frmMain.ETYPE.STATES
             End If
 
             ' Rows of this record are those from lStartPos+1 to lCount.

@@ -148,7 +148,7 @@ Module modTMSLSN
                     ' 0.
                     aGrid(CInt(lCount)).strText = frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                 End If
 
                 If mclsOld.pSerialDev <> mclsNew.pSerialDev Then
@@ -167,7 +167,7 @@ Module modTMSLSN
                         ' record.
                         aGrid(CInt(lCount)).strText = frmStringsTMS.Label18.Text & ": " & mclsNew.pSerialDev
                         aGrid(CInt(lCount)).strValue = ""
-                        aGrid(CInt(lCount)).intEventType = 0
+                        aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                         blnChangeDate = True
                     End If
                 End If
@@ -199,7 +199,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label12.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 'Feueralarm
@@ -216,7 +216,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label13.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 'Störung Airflow
@@ -234,7 +234,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Feuerschicht
@@ -271,7 +271,7 @@ Module modTMSLSN
 
                         aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                        aGrid(CInt(lCount)).intEventType = 1
+                        aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                     End If
                 Next
 
@@ -289,7 +289,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 'Massfluss zu gross
@@ -306,7 +306,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label1.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Massfluss zu Klein
@@ -323,7 +323,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label2.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Dyn. Farbildwert too Large
@@ -340,7 +340,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label4.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Dyn. Farbildwert too Small
@@ -357,7 +357,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label5.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Initialisation Aborted
@@ -374,7 +374,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label3.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'ChamberDirty
@@ -391,7 +391,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label6.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Detector failure
@@ -408,7 +408,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label7.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Program error
@@ -425,7 +425,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label8.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Bus error
@@ -442,7 +442,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label10.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Startup State
@@ -459,7 +459,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 'redundant Fan active
@@ -476,7 +476,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label11.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 'Wrong Sensitivity
@@ -493,7 +493,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Bus ready
@@ -510,7 +510,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label19.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 'RoomIdent at Prealarm failuer
@@ -527,7 +527,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label20.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'RoomIdent Learning
@@ -544,7 +544,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label21.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
 
                 End If
 
@@ -562,7 +562,7 @@ Module modTMSLSN
                     aGrid(CInt(lCount)).strText = frmStringsTMS.Label22.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnValue)
 
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 ' 1 is returned even when no bit changed and no line was added, so the result is

@@ -166,7 +166,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum))
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                 End If
 
 
@@ -191,7 +191,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (frmStringsTTS.Label28.Text & ": " & intTempByte)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
 
 
                     blnSpecificEvent = True
@@ -209,7 +209,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label18.Text & ": " & mclsNew.pSerialDet1)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
 
 
                     blnSpecificEvent = True
@@ -227,7 +227,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label18.Text & ": " & mclsNew.pSerialDet2)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
 
 
                     blnSpecificEvent = True
@@ -264,7 +264,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label4.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -279,7 +279,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label5.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -294,7 +294,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label6.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -311,7 +311,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label7.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -328,7 +328,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label4.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -343,7 +343,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label5.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -358,7 +358,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label6.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -373,7 +373,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label7.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -389,7 +389,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label8.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -404,7 +404,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label9.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -419,7 +419,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label8.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -434,7 +434,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label9.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -449,7 +449,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label10.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -464,7 +464,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label10.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -481,7 +481,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (strCTRL1 & " " & frmStringsTTS.Label10.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -496,7 +496,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (strCTRL1 & " " & frmStringsTTS.Label11.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -513,7 +513,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (frmStringsTTS.Label21.Text & " " & frmStringsTTS.Label19.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 blnTemp = mclsNew.pCutOffSwitchedOff
@@ -527,7 +527,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (frmStringsTTS.Label21.Text & " - " & frmStringsTTS.Label20.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 blnTemp = mclsNew.pCutOffFault
@@ -541,7 +541,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (strCTRL1 & " " & frmStringsTTS.Label12.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -558,7 +558,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label13.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -573,7 +573,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label14.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -589,7 +589,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label15.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -604,7 +604,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label16.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -619,7 +619,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = (strDET1 & " " & frmStringsTTS.Label17.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -635,7 +635,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label13.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -650,7 +650,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label14.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -666,7 +666,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label15.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -681,7 +681,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label16.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -696,7 +696,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = (strDET2 & " " & frmStringsTTS.Label17.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
 
                 End If
 
@@ -713,7 +713,7 @@ Module modTP4
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = (frmStringsTTS.Label23.Text)
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnTemp)
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
 
                 End If
 

@@ -225,7 +225,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum)   'DEVICE TYPE:
                     aGrid(lCount).strValue = ""
-                    aGrid(lCount).intEventType = 0
+                    aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
                 End If
                 ' These prefixes end in " - ", and every row below that uses one adds another
                 ' space before the label text.
@@ -250,7 +250,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTTS.Label28.Text & ": " & bytNumOfDetectors
                     aGrid(lCount).strValue = ""
-                    aGrid(lCount).intEventType = 0
+                    aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 
                     blnFound = True
                 End If
@@ -271,7 +271,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label18.Text & ": " & mclsNew.pSerialDet1  'SERIAL NUMBER
                     aGrid(lCount).strValue = ""
-                    aGrid(lCount).intEventType = 0
+                    aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 
                     blnFound = True
                 End If
@@ -290,7 +290,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label18.Text & ": " & mclsNew.pSerialDet2  'SERIAL NUMBER
                     aGrid(lCount).strValue = ""
-                    aGrid(lCount).intEventType = 0
+                    aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 
                     blnFound = True
                 End If
@@ -328,7 +328,7 @@ Module modTPLSN
                     aGrid(lCount).strValue = ValueConvert(blnVal)
                     ' Relay rows use event type 1. The count and serial rows use 0, fault-type
                     ' rows use 2, and the LSN and alternate sensitivity rows use 3.
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 
                 End If
 
@@ -346,7 +346,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label5.Text    'ACTION ALARM RELAY - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '------------- Event 6 --------------
@@ -363,7 +363,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label6.Text    'FIRE ALARM RELAY - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '------------- Event 7 --------------
@@ -382,7 +382,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label4.Text    'INFO ALARM RELAY - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '------------ Event 8 --------------
@@ -399,7 +399,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label5.Text    'ACTION ALARM RELAY - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '---------- Event 9 ---------------
@@ -416,7 +416,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label6.Text    'FIRE ALARM RELAY - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '---------- Event a------------
@@ -435,7 +435,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTTS.Label7.Text       'FAULT RELAY
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event b --------------
@@ -452,7 +452,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label8.Text    'AIRFLOW TOO SMALL - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event c ----------
@@ -469,7 +469,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label9.Text   'AIRFLOW TOO LARGE - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event d ----------
@@ -486,7 +486,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label8.Text    'AIRFLOW TOO SMALL - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event e ----------
@@ -503,7 +503,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label9.Text    'AIRFLOW TOO LARGE - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event f ----------
@@ -520,7 +520,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label10.Text    'COMMUNICATION ERROR - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event G ----------
@@ -537,7 +537,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label10.Text   'COMMUNICATION ERROR - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event h ----------
@@ -556,7 +556,7 @@ Module modTPLSN
                     ' errors above use strSerial1 and strSerial2 with the same label.
                     aGrid(lCount).strText = strPattern & " " & frmStringsTTS.Label10.Text      'COMMUNICATION ERROR
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event i ----------
@@ -575,7 +575,7 @@ Module modTPLSN
                     ' a detector serial.
                     aGrid(lCount).strText = strPattern & " " & frmStringsTTS.Label11.Text      'COLLECTIVE FAULT
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
 
@@ -595,7 +595,7 @@ Module modTPLSN
                     ' Yes or No.
                     aGrid(lCount).strText = frmStringsTTS.Label25.Text      'LSN NEW DETECTOR LEARNED:
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 3
+                    aGrid(lCount).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 '----------- Event ----------
@@ -614,7 +614,7 @@ Module modTPLSN
                     ' the type 3 LSN row.
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label26.Text    'WRONG DETECTOR ID - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event -----------
@@ -631,7 +631,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label26.Text    'WRONG DETECTOR ID - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '----------- Event ------------
@@ -648,7 +648,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label27.Text    'DIFFERENT SENSITIVITY - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event ------------
@@ -665,7 +665,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label27.Text    'DIFFERENT SENSITIVITY - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '-------- Event  ----------
@@ -685,7 +685,7 @@ Module modTPLSN
                     ' the event numbering.
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label13.Text    'DETECTOR DEFECTIVE - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event 1 ----------
@@ -702,7 +702,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label14.Text    'PROGRAMMING FAULT - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event m --------------------
@@ -719,7 +719,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label15.Text    'DETECTOR DUSTY - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event n --------------------
@@ -736,7 +736,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label16.Text       'PRESSURE POTI - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event o -------------------
@@ -753,7 +753,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet1
                     aGrid(lCount).strText = strSerial1 & " " & frmStringsTTS.Label17.Text       'AIRFLOW LIMIT - DETECTOR 1
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event p -------------------
@@ -772,7 +772,7 @@ Module modTPLSN
                     ' column tell the two detectors apart.
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label13.Text    'DETECTOR DEFECTIVE - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event q -------------------
@@ -789,7 +789,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label14.Text    'PROGRAMMING FAULT - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '---------------- Event r .............
@@ -806,7 +806,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label15.Text    'DETECTOR DUSTY - DETECTOR 2 
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '------------ Event s ----------------------
@@ -823,7 +823,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label16.Text       'PRESSURE POTI - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '----------------- Event t -------------------
@@ -840,7 +840,7 @@ Module modTPLSN
                     aGrid(lCount).strSerialEve = mclsNew.pSerialDet2
                     aGrid(lCount).strText = strSerial2 & " " & frmStringsTTS.Label17.Text       'AIRFLOW LIMIT - DETECTOR 2
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '----------------- Event u -------------------
@@ -859,7 +859,7 @@ Module modTPLSN
                     ' and keeps the event serial.
                     aGrid(lCount).strText = frmStringsTTS.Label23.Text      'ATTENTION! ALTERNATE SENSITIVITY
                     aGrid(lCount).strValue = ValueConvert(blnVal)
-                    aGrid(lCount).intEventType = 3
+                    aGrid(lCount).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 Return 1

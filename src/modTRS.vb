@@ -266,7 +266,7 @@ Module modTRS
 					' label. This row is written before any change row for the same record.
 					aGrid(lCount).strText = frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum) 'New detector detected
 					aGrid(lCount).strValue = ""
-					aGrid(lCount).intEventType = 0
+					aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 				End If
 				
 				'SDR-68000-BN680 PREPARE SCREEN CLASS FOR REVISED TRS
@@ -295,7 +295,7 @@ Module modTRS
 						aGrid(lCount).strSerialEve = mclsNew.pSerialEve
 						aGrid(lCount).strText = frmStringsTRS.Label5.Text & ": " & mclsNew.pSerialDev
 						aGrid(lCount).strValue = ""
-						aGrid(lCount).intEventType = 0
+						aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 						blnDataChanged = True
 					End If
 				End If
@@ -316,7 +316,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label4.Text & ": " & CStr(bytTest)
 					aGrid(lCount).strValue = ""
 					
-					aGrid(lCount).intEventType = 0
+					aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 					blnDataChanged = True
 				End If 'End number of detectors changed
 				
@@ -334,7 +334,7 @@ Module modTRS
 						aGrid(lCount).strSerialEve = mclsNew.pSerialEve
 						aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label5.Text & ": " & mclsNew.pSerialDet1
 						aGrid(lCount).strValue = ""
-						aGrid(lCount).intEventType = 0
+						aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 						blnDataChanged = True
 					End If
 				End If
@@ -353,7 +353,7 @@ Module modTRS
 						aGrid(lCount).strSerialEve = mclsNew.pSerialEve
 						aGrid(lCount).strText = strPrefixDet2 & " " & frmStringsTRS.Label5.Text & ": " & mclsNew.pSerialDet2
 						aGrid(lCount).strValue = ""
-						aGrid(lCount).intEventType = 0
+						aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 						blnDataChanged = True
 					End If
 				End If
@@ -396,7 +396,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label6.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pActionalarm n --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -415,7 +415,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label7.Text 'firealarm
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'fireAlarm n --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -434,7 +434,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet2 & " " & frmStringsTRS.Label6.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pActionalarm n --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -453,7 +453,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet2 & " " & frmStringsTRS.Label7.Text 'firealarm
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'fireAlarm n --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -472,7 +472,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label10.Text 'manual release
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pManualRelease --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -491,7 +491,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label7.Text 'firealarm
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pFireAlarm --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -510,7 +510,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label9.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pReleased --> EventType 1
-					aGrid(lCount).intEventType = 1
+					aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					
 				End If
 				
@@ -530,7 +530,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label8.Text 'fault
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'5.1.5	pFault --> EventType 2
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -549,7 +549,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label11.Text 'doorswitch
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pDoorSwitch --> EventType 3
-					aGrid(lCount).intEventType = 3
+					aGrid(lCount).intEventType = frmMain.ETYPE.STATES
 					
 				End If
 				
@@ -571,7 +571,7 @@ Module modTRS
 						aGrid(lCount).strText = frmStringsTRS.Label12.Text & " " & CStr(intLoop + 1)
 						aGrid(lCount).strValue = ValueConvert(blnValue)
 						'Pxx --> EventType 3
-						aGrid(lCount).intEventType = 3
+						aGrid(lCount).intEventType = frmMain.ETYPE.STATES
 					End If
 				Next 
 				
@@ -592,7 +592,7 @@ Module modTRS
 						aGrid(lCount).strText = frmStringsTRS.Label13.Text & " " & CStr(intLoop + 1)
 						aGrid(lCount).strValue = ValueConvert(blnValue)
 						'pAlarmn --> Grid EventType 1
-						aGrid(lCount).intEventType = 1
+						aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
 					End If
 				Next 
 				
@@ -614,7 +614,7 @@ Module modTRS
 						aGrid(lCount).strText = frmStringsTRS.Label14.Text & " " & CStr(intLoop + 1)
 						aGrid(lCount).strValue = ValueConvert(blnValue)
 						'pFaultn --> Grid EventType 2
-						aGrid(lCount).intEventType = 2
+						aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					End If
 				Next 
 				
@@ -633,7 +633,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label15.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'5.1.17	pAirflowInit --> EventType 3 Pre-Alarm
-					aGrid(lCount).intEventType = 3
+					aGrid(lCount).intEventType = frmMain.ETYPE.STATES
 					
 				End If
 				
@@ -652,7 +652,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label16.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pSystemblocked  --> EventType 3 Pre-alarm
-					aGrid(lCount).intEventType = 3
+					aGrid(lCount).intEventType = frmMain.ETYPE.STATES
 					
 				End If
 				
@@ -671,7 +671,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label17.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pSystemIsolated  --> EventType 3 Pre-alarm
-					aGrid(lCount).intEventType = 3
+					aGrid(lCount).intEventType = frmMain.ETYPE.STATES
 					
 				End If
 				
@@ -690,7 +690,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label18.Text 'voltage low
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pinputVoltageTooLow --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -709,7 +709,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label19.Text 'memory error
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pFaultProgramAndMemory --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -728,7 +728,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label20.Text 'Fan fault
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pFanFault --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -747,7 +747,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label21.Text 'NTC probe fault
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pFaultNTC --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -766,7 +766,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label22.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pBatteryFault --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -785,7 +785,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label23.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pMainsFault --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -804,7 +804,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label24.Text 'manual release fault
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pFaultManualRelease --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -823,7 +823,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label25.Text 'extra modules
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pTooManyExtModules --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -842,7 +842,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label26.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pFaultInExtModule --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -861,7 +861,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label27.Text 'pressure loss
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pPressureLoss --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -880,7 +880,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label28.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pComsFaultExtModules --> Grid EventType 2
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -899,7 +899,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label29.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pComsFaultNetwork --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -918,7 +918,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label30.Text & " 1"
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pComsFaultDetector1 --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -937,7 +937,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label30.Text & " 2"
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pComsFaultDetector2 --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -956,7 +956,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label31.Text 'detector fault
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pDetectorFault1 --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -975,7 +975,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet2 & " " & frmStringsTRS.Label31.Text 'detector fault
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pDetectorFault2 --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -994,7 +994,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label32.Text 'detector Dusty
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pDetectorDusty1 --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1013,7 +1013,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet2 & " " & frmStringsTRS.Label32.Text 'detector Dusty
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pDetectorDusty2 --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1034,7 +1034,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label33.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pAirflowFault --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1054,7 +1054,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label34.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pAirflowTooSmall --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1074,7 +1074,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label35.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pAirflowTooLarge --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1094,7 +1094,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label36.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pAirflowTooSmallDyn --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1114,7 +1114,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label37.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pAirflowTooLargeDyn --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1133,7 +1133,7 @@ Module modTRS
 					aGrid(lCount).strText = strPrefixDet1 & " " & frmStringsTRS.Label38.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pAirflowInitAborted --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1152,7 +1152,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label39.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pLocalizationError --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				
@@ -1171,7 +1171,7 @@ Module modTRS
 					aGrid(lCount).strText = frmStringsTRS.Label40.Text
 					aGrid(lCount).strValue = ValueConvert(blnValue)
 					'pInternalModuleMissing --> EventType 2 Fault
-					aGrid(lCount).intEventType = 2
+					aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
 					
 				End If
 				

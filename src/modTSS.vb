@@ -121,7 +121,7 @@ Module modTSS
                     aGrid(lCount).strText = frmStrings.Label24.Text & ": " & _
                                             frmMain.GetDeviceName(intDeviceNum)
                     aGrid(lCount).strValue = ""
-                    aGrid(lCount).intEventType = 0
+                    aGrid(lCount).intEventType = frmMain.ETYPE.INTERN
 
                 End If
 
@@ -144,7 +144,7 @@ Module modTSS
                     aGrid(lCount).strText = frmStringsTSS.Label27.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
                     ' Event type 1 is used only for the three alarm relay rows.
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '   ACTION ALARM RELAY
@@ -159,7 +159,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label26.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '   FIRE ALARM RELAY
@@ -174,7 +174,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label25.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 1
+                    aGrid(lCount).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 '  FAULT RELAY 1
@@ -190,7 +190,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label28.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     PIPE 1 OPEN
@@ -207,7 +207,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label1.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     PIPE 1 CLOSE
@@ -222,7 +222,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label3.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     SENSOR 1 DAMAGE
@@ -237,7 +237,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label5.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     TEMP SENSOR DAMAGE
@@ -252,7 +252,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label7.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     PRESSURE SENSOR DAMAGE
@@ -267,7 +267,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label8.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     NO INITIAL VALUE
@@ -283,7 +283,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label9.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     ERROR INITIAL VALUE SAVING
@@ -298,7 +298,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label10.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '     DRIFT WARNING
@@ -314,7 +314,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label11.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 3
+                    aGrid(lCount).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 '     DRIFT FAILURE
@@ -329,7 +329,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label12.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '   FAULT DETECTOR 1
@@ -344,7 +344,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label13.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 ' WRONG DETECTOR TYPE
@@ -359,7 +359,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label15.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 ' SMOKE SIGNAL INVALID
@@ -374,7 +374,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label17.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '---------------------------------------------------------------------
@@ -394,7 +394,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label19.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 3
+                    aGrid(lCount).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 '   DIRECT MODE
@@ -409,7 +409,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label20.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 3
+                    aGrid(lCount).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 ' POWER SUPPLY FAILURE
@@ -424,7 +424,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label21.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '   POWER ON RESET
@@ -439,7 +439,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label22.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 3
+                    aGrid(lCount).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 '   WATCHDOG ACTIVATED
@@ -454,7 +454,7 @@ Module modTSS
                     aGrid(lCount).strSerialEve = mclsNew.pSerialEve
                     aGrid(lCount).strText = frmStringsTSS.Label23.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '   RESET DETECTED
@@ -471,7 +471,7 @@ Module modTSS
                     ' frmStrings used for the device row.
                     aGrid(lCount).strText = frmStringsTSS.Label24.Text
                     aGrid(lCount).strValue = ValueConvert(blnValue)
-                    aGrid(lCount).intEventType = 2
+                    aGrid(lCount).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 If lCount > lCntIdle Then

@@ -209,7 +209,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = frmStrings.Label24.Text & ": " & frmMain.GetDeviceName(intDeviceNum)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                 End If
 
                 Dim strDeviceText As String = frmStringsTTS.Label1.Text & " - "
@@ -233,7 +233,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = frmStringsTTS.Label28.Text & ": " & CStr(intNumber)
                     aGrid(CInt(lCount)).strValue = ""
-                    aGrid(CInt(lCount)).intEventType = 0
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                     blnFiller = True
                 End If
 
@@ -252,7 +252,7 @@ Module modTTS
                                                       frmStringsTTS.Label18.Text & ": " &
                                                       mclsNew.pSerialDet1
                         aGrid(CInt(lCount)).strValue = ""
-                        aGrid(CInt(lCount)).intEventType = 0
+                        aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                         blnFiller = True
                     End If
                 End If
@@ -271,7 +271,7 @@ Module modTTS
                                                       frmStringsTTS.Label18.Text & ": " &
                                                       mclsNew.pSerialDet2
                         aGrid(CInt(lCount)).strValue = ""
-                        aGrid(CInt(lCount)).intEventType = 0
+                        aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.INTERN
                         blnFiller = True
                     End If
                 End If
@@ -306,7 +306,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label4.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 blnFire = mclsNew.pActionAlarmRelay1
@@ -319,7 +319,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label5.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
 
@@ -333,7 +333,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label6.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 blnFire = mclsNew.pFaultRelay1
@@ -346,7 +346,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label7.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 ' Relay2
@@ -361,7 +361,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label4.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 blnFire = mclsNew.pActionAlarmRelay2
@@ -374,7 +374,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label5.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 blnFire = mclsNew.pFireAlarmRelay2
@@ -387,7 +387,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label6.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 1
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.ALARMS
                 End If
 
                 blnFire = mclsNew.pFaultRelay2
@@ -400,7 +400,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label7.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '---Status 2
@@ -415,7 +415,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label8.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pAirflowTooLarge1
@@ -428,7 +428,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Relay 2
@@ -442,7 +442,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label8.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pAirflowTooLarge2
@@ -455,7 +455,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 ' The per-detector and device communication errors share the Label10 text. Only
@@ -470,7 +470,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label10.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pCommunicationErrorDet2
@@ -483,7 +483,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label10.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 ' Device-wide rows use the device prefix and the event serial.
@@ -497,7 +497,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = strDeviceText & " " & frmStringsTTS.Label10.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pCollectiveFault
@@ -510,7 +510,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = strDeviceText & " " & frmStringsTTS.Label11.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 ' Cut-off present and switched off are logged as type 3. Cut-off fault below is
@@ -525,7 +525,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = frmStringsTTS.Label21.Text & " " & frmStringsTTS.Label19.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 blnFire = mclsNew.pCutOffSwitchedOff
@@ -538,7 +538,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = frmStringsTTS.Label21.Text & " - " & frmStringsTTS.Label20.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 blnFire = mclsNew.pCutOffFault
@@ -551,7 +551,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = strDeviceText & " " & frmStringsTTS.Label12.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '---Status 3
@@ -566,7 +566,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label13.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pProgramFault1
@@ -579,7 +579,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pDetectorDusty1
@@ -592,7 +592,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pPressurePoti1
@@ -605,7 +605,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label16.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pAirflowLimit1
@@ -618,7 +618,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
                     aGrid(CInt(lCount)).strText = strDetector1Text & " " & frmStringsTTS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 'Detector 2
@@ -632,7 +632,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label13.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pProgramFault2
@@ -645,7 +645,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pDetectorDusty2
@@ -658,7 +658,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pPressurePoti2
@@ -671,7 +671,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label16.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 blnFire = mclsNew.pAirflowLimit2
@@ -684,7 +684,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
                     aGrid(CInt(lCount)).strText = strDetector2Text & " " & frmStringsTTS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 2
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.FAULTS
                 End If
 
                 '---Status 4
@@ -699,7 +699,7 @@ Module modTTS
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
                     aGrid(CInt(lCount)).strText = frmStringsTTS.Label23.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnFire)
-                    aGrid(CInt(lCount)).intEventType = 3
+                    aGrid(CInt(lCount)).intEventType = frmMain.ETYPE.STATES
                 End If
 
                 If lCount > lIScrollPosition Then
