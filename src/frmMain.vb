@@ -143,7 +143,7 @@ Public Class frmMain
 
         Try
             ' If the setting cannot be read, the system UI culture is kept unchanged.
-            LoadProgramLanguage((CInt(My.Settings.CultureNumber)))
+            LoadProgramLanguage(CInt(My.Settings.CultureNumber))
         Catch ex As Exception
 
         End Try
@@ -922,12 +922,12 @@ Public Class frmMain
     ''' digits form a valid yyMMdd date. Each such day is bolded.
     ''' </summary>
     Private Sub CheckFolder()
-        Dim strFiles As String
+        Dim strFile As String
         Dim intFileCount As Integer = 0
-        Dim strFileExtension As String
+        Dim strFileName As String
 
         ' 8 name characters plus the 4 of ".txt".
-        Dim intExtensionLenght As Integer = 12
+        Dim intNameAndExtensionLength As Integer = 12
 
         Dim strYear As String
         Dim strMonth As String
@@ -944,13 +944,13 @@ Public Class frmMain
         objMonthCalendar.RemoveAllBoldedDates()
 
         Try
-            For Each strFiles In My.Computer.FileSystem.GetFiles(mudtData.strDir, FileIO.SearchOption.SearchTopLevelOnly, "????????" & mstrFILEEXTENSION)
+            For Each strFile In My.Computer.FileSystem.GetFiles(mudtData.strDir, FileIO.SearchOption.SearchTopLevelOnly, "????????" & mstrFILEEXTENSION)
                 Try
-                    strFileExtension = strFiles.Substring(strFiles.Length - intExtensionLenght, intExtensionLenght - mstrFILEEXTENSION.Length)
-                    If IsNumeric(strFileExtension) Then
-                        strYear = "20" & strFileExtension.Substring(0, 2)
-                        strMonth = strFileExtension.Substring(2, 2)
-                        strDay = strFileExtension.Substring(4, 2)
+                    strFileName = strFile.Substring(strFile.Length - intNameAndExtensionLength, intNameAndExtensionLength - mstrFILEEXTENSION.Length)
+                    If IsNumeric(strFileName) Then
+                        strYear = "20" & strFileName.Substring(0, 2)
+                        strMonth = strFileName.Substring(2, 2)
+                        strDay = strFileName.Substring(4, 2)
                         intYear = CInt(strYear)
                         intMonth = CInt(strMonth)
                         intDay = CInt(strDay)
