@@ -1,8 +1,6 @@
 Imports Microsoft.Win32
 Imports System.Security.Cryptography
 Imports System.IO.Ports
-Imports EventViewerNUx.clsDetector
-Imports EventViewerNUx.clsLookupTable
 
 ''' <summary>
 ''' Flat holder for one interface unit's status. SetClassObjects rewrites every flag and both
