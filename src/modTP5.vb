@@ -56,7 +56,7 @@ Module modTP5
         Dim bytTS(1) As Byte
         Dim bytSerialEvent(1) As Byte
         Dim bytNumberOfDetectors As Byte
-        Dim strField38() As String
+        Dim astrValue() As String
         Dim blnSerialUpdate As Boolean = False
 
         ' Field 39 is read below, so a record with fewer than 40 fields is rejected here before
@@ -69,23 +69,23 @@ Module modTP5
             Dim lngCounter As Long
             Dim bytField_DetectorMode As Byte
             Dim strField_ProgrammID As String
-            Dim strField19 As String
+            Dim strPos As String
             Dim strField_IsoLang As String
             Dim strField_DateTime As String
-            Dim strField_DeviceText As String
-            Dim strField_DetectorText As String
-            Dim strField_DeviceDetectorText As String
+            Dim strDetector1Text As String
+            Dim strDetector2Text As String
+            Dim strDeviceText As String
             Dim intSelectedPage As Byte
 
-            strField19 = astrField(3).Replace(" ", "")
+            strPos = astrField(3).Replace(" ", "")
 
             ' A paired field must split into exactly two parts. For example "12;34" gives upper
             ' bound 1 and is accepted. "12" or "1;2;3" returns 0. "12;" splits into "12" and an
             ' empty part, which CByte rejects through the Catch.
-            strField38 = astrField(4).Split(CChar(mstrSEPARATOR))
-            If strField38.GetUpperBound(0) = 1 Then
-                For lngCounter = 0 To strField38.GetUpperBound(0)
-                    bytFieldSerialDev(lngCounter) = CByte(strField38(lngCounter))
+            astrValue = astrField(4).Split(CChar(mstrSEPARATOR))
+            If astrValue.GetUpperBound(0) = 1 Then
+                For lngCounter = 0 To astrValue.GetUpperBound(0)
+                    bytFieldSerialDev(lngCounter) = CByte(astrValue(lngCounter))
                 Next
             Else
                 Decoder_TP5 = 0
@@ -97,10 +97,10 @@ Module modTP5
             bytField_DetectorMode = CByte(astrField(6))
             intSelectedPage = CByte(astrField(10))
 
-            strField38 = astrField(11).Split(CChar(mstrSEPARATOR))
-            If strField38.GetUpperBound(0) = 1 Then
-                For lngCounter = 0 To strField38.GetUpperBound(0)
-                    bytFieldSerialDet1(lngCounter) = CByte(strField38(lngCounter))
+            astrValue = astrField(11).Split(CChar(mstrSEPARATOR))
+            If astrValue.GetUpperBound(0) = 1 Then
+                For lngCounter = 0 To astrValue.GetUpperBound(0)
+                    bytFieldSerialDet1(lngCounter) = CByte(astrValue(lngCounter))
                 Next
             Else
                 Decoder_TP5 = 0
@@ -116,20 +116,20 @@ Module modTP5
                 Exit Function
             End If
 
-            strField38 = astrField(16).Split(CChar(mstrSEPARATOR))
-            If strField38.GetUpperBound(0) = 1 Then
-                For lngCounter = 0 To strField38.GetUpperBound(0)
-                    bytFieldSerialDet2(lngCounter) = CByte(strField38(lngCounter))
+            astrValue = astrField(16).Split(CChar(mstrSEPARATOR))
+            If astrValue.GetUpperBound(0) = 1 Then
+                For lngCounter = 0 To astrValue.GetUpperBound(0)
+                    bytFieldSerialDet2(lngCounter) = CByte(astrValue(lngCounter))
                 Next
             Else
                 Decoder_TP5 = 0
                 Exit Function
             End If
 
-            strField38 = astrField(26).Split(CChar(mstrSEPARATOR))
-            If strField38.GetUpperBound(0) = 1 Then
-                For lngCounter = 0 To strField38.GetUpperBound(0)
-                    bytSerialEvent(lngCounter) = CByte(strField38(lngCounter))
+            astrValue = astrField(26).Split(CChar(mstrSEPARATOR))
+            If astrValue.GetUpperBound(0) = 1 Then
+                For lngCounter = 0 To astrValue.GetUpperBound(0)
+                    bytSerialEvent(lngCounter) = CByte(astrValue(lngCounter))
                 Next
             Else
                 Decoder_TP5 = 0
@@ -146,10 +146,10 @@ Module modTP5
             End If
 
             ' Field 39 is the last index read, which matches the length check at the top.
-            strField38 = astrField(39).Split(CChar(mstrSEPARATOR))
-            If strField38.GetUpperBound(0) = 1 Then
-                For lngCounter = 0 To strField38.GetUpperBound(0)
-                    bytTS(lngCounter) = CByte(strField38(lngCounter))
+            astrValue = astrField(39).Split(CChar(mstrSEPARATOR))
+            If astrValue.GetUpperBound(0) = 1 Then
+                For lngCounter = 0 To astrValue.GetUpperBound(0)
+                    bytTS(lngCounter) = CByte(astrValue(lngCounter))
                 Next
             Else
                 Decoder_TP5 = 0
@@ -208,8 +208,8 @@ Module modTP5
                 strField_DateTime = strDate & " - " & strTime
                 ' Field 3 is appended only when it is exactly one character after removing spaces.
                 ' " A " gives "date - time - A". Longer values are not shown.
-                If strField19.Length = 1 Then
-                    strField_DateTime = strField_DateTime & " - " & strField19
+                If strPos.Length = 1 Then
+                    strField_DateTime = strField_DateTime & " - " & strPos
                 End If
                 If blnNewDev Then ' Geräteinfo nur bei neuem Gerätenummer speichern.
                     ' lCount is raised before each write, so it always points at the last filled
@@ -232,9 +232,9 @@ Module modTP5
                 ' states and Label3 for detector 2 states. Each prefix ends in " - ", and the
                 ' blocks add another " " after it. A prefix "P" with item "Q" therefore reads "P -
                 ' Q".
-                strField_DeviceDetectorText = frmStringsTTS.Label1.Text & " - "
-                strField_DeviceText = frmStringsTTS.Label2.Text & " - "
-                strField_DetectorText = frmStringsTTS.Label3.Text & " - "
+                strDeviceText = frmStringsTTS.Label1.Text & " - "
+                strDetector1Text = frmStringsTTS.Label2.Text & " - "
+                strDetector2Text = frmStringsTTS.Label3.Text & " - "
 
                 bytNumberOfDetectors = mclsNew.pNumberOfDetectors
                 ' The count is copied into mclsOld before the row is written, so an unchanged
@@ -269,7 +269,7 @@ Module modTP5
                         aGrid(CInt(lCount)).intDevice = intDeviceNum
                         aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                         aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
-                        aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                        aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                       " " & _
                                                       frmStringsTTS.Label18.Text & _
                                                       ": " & _
@@ -290,7 +290,7 @@ Module modTP5
                         aGrid(CInt(lCount)).intDevice = intDeviceNum
                         aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                         aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
-                        aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                        aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                       " " & _
                                                       frmStringsTTS.Label18.Text & _
                                                       ": " & _
@@ -349,7 +349,7 @@ Module modTP5
                     ' pSerialEve.
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label4.Text
 
@@ -371,7 +371,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label5.Text
 
@@ -391,7 +391,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label6.Text
 
@@ -411,7 +411,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label7.Text
 
@@ -434,7 +434,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label4.Text
 
@@ -454,7 +454,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label5.Text
 
@@ -474,7 +474,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label6.Text
 
@@ -494,7 +494,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label7.Text
 
@@ -514,7 +514,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label8.Text
 
@@ -534,7 +534,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -553,7 +553,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label8.Text
 
@@ -573,7 +573,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label9.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -592,7 +592,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label10.Text
 
@@ -611,7 +611,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label10.Text
 
@@ -633,7 +633,7 @@ Module modTP5
                     ' This is the device-wide communication state, separate from the per-detector
                     ' communication flags above. It uses the device-wide prefix and the event
                     ' serial.
-                    aGrid(CInt(lCount)).strText = strField_DeviceDetectorText & _
+                    aGrid(CInt(lCount)).strText = strDeviceText & _
                                                   " " & _
                                                   frmStringsTTS.Label10.Text
 
@@ -653,7 +653,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceDetectorText & _
+                    aGrid(CInt(lCount)).strText = strDeviceText & _
                                                   " " & _
                                                   frmStringsTTS.Label11.Text
 
@@ -715,7 +715,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialEve
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceDetectorText & _
+                    aGrid(CInt(lCount)).strText = strDeviceText & _
                                                   " " & _
                                                   frmStringsTTS.Label12.Text
 
@@ -736,7 +736,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label13.Text
 
@@ -756,7 +756,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -775,7 +775,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -794,7 +794,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label16.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -813,7 +813,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet1
 
-                    aGrid(CInt(lCount)).strText = strField_DeviceText & _
+                    aGrid(CInt(lCount)).strText = strDetector1Text & _
                                                   " " & _
                                                   frmStringsTTS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -832,7 +832,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label13.Text
 
@@ -852,7 +852,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label14.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -871,7 +871,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label15.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -890,7 +890,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label16.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
@@ -909,7 +909,7 @@ Module modTP5
                     aGrid(CInt(lCount)).strSerialDev = mclsNew.pSerialDev
                     aGrid(CInt(lCount)).strSerialEve = mclsNew.pSerialDet2
 
-                    aGrid(CInt(lCount)).strText = strField_DetectorText & _
+                    aGrid(CInt(lCount)).strText = strDetector2Text & _
                                                   " " & _
                                                   frmStringsTTS.Label17.Text
                     aGrid(CInt(lCount)).strValue = ValueConvert(blnField_performed)
